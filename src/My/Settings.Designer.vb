@@ -127,6 +127,18 @@ Namespace My
                 Me("G_Publish") = value
             End Set
         End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("localhost")>  _
+        Public Property RedisConnection() As String
+            Get
+                Return CType(Me("RedisConnection"),String)
+            End Get
+            Set
+                Me("RedisConnection") = value
+            End Set
+        End Property
     End Class
 End Namespace
 
