@@ -1,12 +1,5 @@
-Imports System.Text.RegularExpressions
-Imports Telephone.AdminLog
-
 Public Class ApplicationLogTests
     Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
-
-    Private Function WrittenLines() As String()
-        Return File.ReadAllLines(ApplicationLog.LogFilePath)
-    End Function
 
     <Fact>
     Public Sub WritesTaggedLinesIntoTheDailyFile()
@@ -21,7 +14,7 @@ Public Class ApplicationLogTests
         ApplicationLog.WriteDatabaseLog("d")
         ApplicationLog.WriteLog("LongerThan8", "x")
 
-        Dim lines = WrittenLines()
+        Dim lines = File.ReadAllLines(ApplicationLog.LogFilePath)
         Dim expected = {"[Trace   ]t", "[Warning ]w", "[Error   ]e", "[Database]d", "[LongerThan8]x"}
         Assert.Equal(expected.Length, lines.Length)
         For i = 0 To lines.Length - 1

@@ -1,5 +1,3 @@
-Imports System.Collections.Concurrent
-
 Public Class RedisSubscriberTests
     Implements IDisposable
 
