@@ -75,8 +75,8 @@ Public Class publicMode
         Dim sh As String = ""
         Dim sb As String = ""
         Dim j As Integer = 0
-        For j = 0 To str.Length - 1 Step 2
-            sb = str.Substring(j, 1)
+        For j = 0 To str.Length - 1
+            sb = Hex(Asc(str.Substring(j, 1)))
             If sb.Length = 1 Then
                 sb = "0" & sb
             End If

@@ -33,6 +33,7 @@ Public Class PublicModeTests
     Public Sub ConvertsTextAndNumbersToBytes()
         Assert.Equal("4142", publicMode.StringToHexString("AB"))
         Assert.Equal("4142", publicMode.StringToHex("AB"))
+        Assert.Equal("4109", publicMode.StringToHex2("A" & vbTab))
         Assert.Equal("AB", publicMode.ByteToString(publicMode.StringToByte("AB")))
         Assert.Equal(New Byte() {&H34, &H12}, publicMode.IntToByteHB(&H51234))
         Assert.Equal(New Byte() {&H12, &H34}, publicMode.IntToByteLB(&H51234))
