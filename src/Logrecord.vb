@@ -112,7 +112,13 @@ Public Class RuningLog
     End Sub
     Public Sub WriteLog(node As LogNode)
         If (Not (Directory.Exists(LogFilePath))) Then
-            Directory.CreateDirectory(LogFilePath)
+            ' A folder or file that can't be made or written (a lock held by another process) drops
+            ' the message, and the log thread goes on.
+            Try
+                Directory.CreateDirectory(LogFilePath)
+            Catch ex As Exception
+                Exit Sub
+            End Try
         End If
         ' One file per local day, named yyyy-MM-dd.log, dated when the node is written, not when
         ' it was queued.
@@ -133,7 +139,10 @@ Public Class RuningLog
         If (node.ShowTime) Then
             text = AddTimeStamps(text)
         End If
-        File.AppendAllText(LogFilePath & "\" & file_path, text & vbCrLf)
+        Try
+            File.AppendAllText(LogFilePath & "\" & file_path, text & vbCrLf)
+        Catch ex As Exception
+        End Try
     End Sub
     Public Shared Function AddTimeStamps(str As String) As String
         Return Now.ToString("yyyy-MM-dd HH:mm:ss:fff") & " " & str

@@ -70,4 +70,19 @@ Public Class RuningLogTests
         Assert.DoesNotContain("lost", FileText())
         Assert.Contains("[Info] all", box.Text)
     End Sub
+
+    <Fact>
+    Public Sub DropsWhatCannotBeWrittenAndGoesOn()
+        File.WriteAllText(dir, "")
+        log.AddLogNode(New LogNode("no folder", RuningLog.LogType.e_info, RuningLog.LogMode.e_fileandRichTextBox))
+        Assert.True(Wait.Until(Function() box.Text.Contains("no folder")))
+        File.Delete(dir)
+        Directory.CreateDirectory(dir)
+        Using locked As New FileStream(Path.Combine(dir, Now.ToString("yyyy-MM-dd") & ".log"), FileMode.Create, FileAccess.Write, FileShare.None)
+            log.AddLogNode(New LogNode("locked", RuningLog.LogType.e_info, RuningLog.LogMode.e_fileandRichTextBox))
+            Assert.True(Wait.Until(Function() box.Text.Contains("locked")))
+        End Using
+        Assert.True(log.LogThread.IsAlive)
+        Assert.Equal("", FileText())
+    End Sub
 End Class
