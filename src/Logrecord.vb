@@ -18,7 +18,11 @@ Public Class RuningLog
     Public Sub LogThreadFunc()
         While (True)
             If (logQueue.Count > 0)
-                Dim node As LogNode = logQueue.Dequeue()
+                Dim node As LogNode
+                ' AddLogNode is called from other threads, so the queue is only changed under its lock.
+                SyncLock logQueue
+                    node = logQueue.Dequeue()
+                End SyncLock
                 Select Case node.LogMode
                     Case LogMode.e_file
                         WriteLog(node)
@@ -54,7 +58,9 @@ Public Class RuningLog
         End While
     End Sub
     Public Sub AddLogNode(node As LogNode)
-        logQueue.Enqueue(node)
+        SyncLock logQueue
+            logQueue.Enqueue(node)
+        End SyncLock
     End Sub
     Public Sub CloseThread()
         If (Not IsNothing(LogThread) And LogThread.IsAlive)

@@ -85,4 +85,17 @@ Public Class RuningLogTests
         Assert.True(log.LogThread.IsAlive)
         Assert.Equal("", FileText())
     End Sub
+
+    <Fact>
+    Public Sub KeepsEveryNodeAddedFromManyThreads()
+        log.CloseThread()
+        Assert.True(log.LogThread.Join(5000))
+        Dim node As New LogNode("n", RuningLog.LogType.e_info, RuningLog.LogMode.e_console)
+        Threading.Tasks.Parallel.For(0, 4, Sub(i)
+                                               For n = 1 To 100000
+                                                   log.AddLogNode(node)
+                                               Next
+                                           End Sub)
+        Assert.Equal(400000, log.logQueue.Count)
+    End Sub
 End Class
