@@ -44,10 +44,8 @@ Public Class publicMode
         ' on the system locale.
         Return Encoding.Default.GetBytes(str)
     End Function
-    Public Shared Function StringToHexString(b As String) As String
-        Dim data As Byte()
-        data = StringToByte(b)
-        Return ByteToHex(data)
+    Public Shared Function StringToHexString(str As String) As String
+        Return ByteToHex(StringToByte(str))
     End Function
     Public Shared Function ByteToString(b As Byte()) As String
         Return Encoding.Default.GetString(b)
@@ -72,17 +70,16 @@ Public Class publicMode
         Return s
     End Function
     Public Shared Function StringToHex2(ByVal str As String) As String
-        Dim sh As String = ""
-        Dim sb As String = ""
-        Dim j As Integer = 0
-        For j = 0 To str.Length - 1
-            sb = Hex(Asc(str.Substring(j, 1)))
-            If sb.Length = 1 Then
-                sb = "0" & sb
+        Dim hexString As String = ""
+        Dim charHex As String
+        For j As Integer = 0 To str.Length - 1
+            charHex = Hex(Asc(str.Substring(j, 1)))
+            If charHex.Length = 1 Then
+                charHex = "0" & charHex
             End If
-            sh &= sb
+            hexString &= charHex
         Next
-        Return sh
+        Return hexString
     End Function
     Public Shared Function StringToHex3(ByVal str As String) As String
         Dim strHex As String = ""
@@ -125,8 +122,7 @@ Public Class publicMode
         Next
         Return returnStr
     End Function
-    Public Shared Function HexStringToByte(ByVal hexstr As String) As Byte()
-        Dim hex = hexstr
+    Public Shared Function HexStringToByte(ByVal hex As String) As Byte()
         If String.IsNullOrEmpty(hex) Then
             Return Nothing
         End If
@@ -138,30 +134,30 @@ Public Class publicMode
         End If
         Dim buffer As Byte() = Nothing
         Try
-            buffer = Enumerable.Range(0, hex.Length).Where(Function(x) x Mod 2 = 0).[Select](Function(x) Convert.ToByte(hex.Substring(x, 2), 16)).ToArray()
+            buffer = Enumerable.Range(0, hex.Length).Where(Function(x) x Mod 2 = 0).Select(Function(x) Convert.ToByte(hex.Substring(x, 2), 16)).ToArray()
         Catch
             buffer = Nothing
         End Try
         Return buffer
     End Function
     Public Shared Function IntToByteHB(i As Integer) As Byte()
-        Dim abyte0 As Byte() = New Byte(1) {}
+        Dim bytes As Byte() = New Byte(1) {}
         ' The upper 16 bits are dropped. On little-endian machines, &H1234 gives {&H34, &H12} here
         ' and {&H12, &H34} from IntToByteLB.
-        Dim intbyte As Byte() = System.BitConverter.GetBytes(i)
-        abyte0(0) = intbyte(0)
-        abyte0(1) = intbyte(1)
-        Return (abyte0)
+        Dim intBytes As Byte() = System.BitConverter.GetBytes(i)
+        bytes(0) = intBytes(0)
+        bytes(1) = intBytes(1)
+        Return bytes
     End Function
     ''' <summary>
     ''' 高位在前，转换整数为两位的字节数组
     ''' </summary>
     Public Shared Function IntToByteLB(i As Integer) As Byte()
-        Dim abyte0 As Byte() = New Byte(1) {}
-        Dim intbyte As Byte() = System.BitConverter.GetBytes(i)
-        abyte0(0) = intbyte(1)
-        abyte0(1) = intbyte(0)
-        Return (abyte0)
+        Dim bytes As Byte() = New Byte(1) {}
+        Dim intBytes As Byte() = System.BitConverter.GetBytes(i)
+        bytes(0) = intBytes(1)
+        bytes(1) = intBytes(0)
+        Return bytes
     End Function
 
 End Class
