@@ -8,7 +8,7 @@ Public NotInheritable Class ApplicationLog
     ''' <summary>
     ''' Log文件存放路径
     ''' </summary>
-    Private Shared _logPath As String = My.Application.Info.DirectoryPath
+    Private Shared _logDirPath As String = My.Application.Info.DirectoryPath
 
     ''' <summary>
     ''' 获取或设置Log文件存放路径
@@ -17,13 +17,13 @@ Public NotInheritable Class ApplicationLog
         Get
             ' Only an empty string falls back to the application folder; Nothing is returned as it
             ' is.
-            If Object.Equals(_logPath, String.Empty) Then
-                _logPath = My.Application.Info.DirectoryPath
+            If Object.Equals(_logDirPath, String.Empty) Then
+                _logDirPath = My.Application.Info.DirectoryPath
             End If
-            Return _logPath
+            Return _logDirPath
         End Get
         Set(ByVal value As String)
-            _logPath = value
+            _logDirPath = value
             ' Rebuilt here so LogFilePath follows the new folder, using the current date.
             _logFilePath = String.Format("{0}{1}{2}_{3:yyyyMMdd}.Log", LogDirPath, Path.DirectorySeparatorChar, LogFilePrefix, DateTime.Now)
         End Set
@@ -99,7 +99,7 @@ Public NotInheritable Class ApplicationLog
     ''' </summary>
     Public Shared Sub WriteErrorLog(ByVal msg As String)
         ' A Nothing msg throws here, outside the lock and its Try.
-        WriteLog(LogType.[Error], msg.ToString())
+        WriteLog(LogType.Error, msg.ToString())
     End Sub
 
     ''' <summary>
@@ -130,16 +130,16 @@ Public NotInheritable Class ApplicationLog
         ' Serialises writers in this process; each entry opens, appends and closes the file.
         SyncLock LogLock
             Try
-                Dim sbException As New StringBuilder
-                sbException.Append(String.Format("[{0}]", DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss:fff ")))
+                Dim sbEntry As New StringBuilder
+                sbEntry.Append(String.Format("[{0}]", DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss:fff ")))
                 ' Pads to 8, the length of Database, so tags line up: Trace becomes "Trace   ".
                 ' Longer text is not cut.
-                sbException.Append(String.Format("[{0}]", logType.PadRight(8)))
-                sbException.Append(msg)
+                sbEntry.Append(String.Format("[{0}]", logType.PadRight(8)))
+                sbEntry.Append(msg)
                 ' The path is rebuilt on every write from today's date, so entries roll into a new
                 ' file each day, while LogFilePath keeps the date of its last set.
                 Using sw As StreamWriter = File.AppendText(String.Format("{0}{1}{2}_{3:yyyyMMdd}.Log", LogDirPath, Path.DirectorySeparatorChar, LogFilePrefix, DateTime.Now))
-                    sw.WriteLine(sbException.ToString())
+                    sw.WriteLine(sbEntry.ToString())
                 End Using
             Catch ex As Exception
                 ' Write failures are swallowed and only go to the console; callers are never told.
