@@ -6,10 +6,10 @@ Public Class RuningLog
     Public LogLevel As Integer = 0
     Public logQueue As New Queue(Of LogNode)
     Public RichTextBox As RichTextBox
-    Public LogFilePath As String
+    Public LogDirPath As String
     Public LogThread As Threading.Thread
-    Public Sub New(ric As RichTextBox, logFile As String)
-        LogFilePath = logFile
+    Public Sub New(ric As RichTextBox, logDir As String)
+        LogDirPath = logDir
         RichTextBox = ric
         logQueue = New Queue(Of LogNode)
         LogThread = New Thread(AddressOf LogThreadFunc)
@@ -117,23 +117,23 @@ Public Class RuningLog
         End If
     End Sub
     Public Sub WriteLog(node As LogNode)
-        If (Not (Directory.Exists(LogFilePath))) Then
+        If (Not (Directory.Exists(LogDirPath))) Then
             ' A folder or file that can't be made or written (a lock held by another process) drops
             ' the message, and the log thread goes on.
             Try
-                Directory.CreateDirectory(LogFilePath)
+                Directory.CreateDirectory(LogDirPath)
             Catch ex As Exception
                 Exit Sub
             End Try
         End If
         ' One file per local day, named yyyy-MM-dd.log, dated when the node is written, not when
         ' it was queued.
-        Dim file_path As String = Now.ToString("yyyy-MM-dd") & ".log"
-        If (Not (File.Exists(LogFilePath & "\" & file_path))) Then
+        Dim fileName As String = Now.ToString("yyyy-MM-dd") & ".log"
+        If (Not (File.Exists(LogDirPath & "\" & fileName))) Then
             Try
                 ' Dispose closes the new file so AppendAllText can open it. If creation fails, the
                 ' message is dropped.
-                File.Create(LogFilePath & "\" & file_path).Dispose()
+                File.Create(LogDirPath & "\" & fileName).Dispose()
             Catch ex As Exception
                 Exit Sub
             End Try
@@ -146,7 +146,7 @@ Public Class RuningLog
             text = AddTimeStamps(text)
         End If
         Try
-            File.AppendAllText(LogFilePath & "\" & file_path, text & vbCrLf)
+            File.AppendAllText(LogDirPath & "\" & fileName, text & vbCrLf)
         Catch ex As Exception
         End Try
     End Sub
