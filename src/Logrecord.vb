@@ -1,4 +1,3 @@
-Imports System.Drawing.Text
 Imports System.IO
 Imports System.Threading
 
@@ -26,30 +25,23 @@ Public Class RuningLog
                 Select Case node.LogMode
                     Case LogMode.e_file
                         WriteLog(node)
-                        Exit Select
                     Case LogMode.e_console
                         Console.WriteLine(node.LogText)
-                        Exit Select
                     Case LogMode.e_RichTextBox
                         WriteRichTextBox(node)
-                        Exit Select
                     Case LogMode.e_fileandconsole
                         WriteLog(node)
                         Console.WriteLine(node.LogText)
-                        Exit Select
                     Case LogMode.e_fileandRichTextBox
                         WriteLog(node)
                         WriteRichTextBox(node)
-                        Exit Select
                     Case LogMode.e_consoleandRichTextBox
                         Console.WriteLine(node.LogText)
                         WriteRichTextBox(node)
-                        Exit Select
                     Case LogMode.e_both
                         WriteLog(node)
                         Console.WriteLine(node.LogText)
                         WriteRichTextBox(node)
-                        Exit Select
                 End Select
             End If
             ' Only one node is taken per pass, so the thread drains about 100 messages a second at
